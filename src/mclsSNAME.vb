@@ -1469,7 +1469,7 @@ Public Class mclsSNAME
         strSQL = strSQL & " ORDER BY 1  "
 
         'データセットクリア（Delete)
-        mDBTable.Clear()
+        DBTable.Clear()
         Try
             With mcmdMate
                 .CommandText = strSQL    ' １）ＳＱＬ作成 
