@@ -50,15 +50,7 @@ Public MustInherit Class TestDB
     End Function
 
     Protected Shared Sub Exec(ByVal strSQL As String, ByVal ParamArray values() As Object)
-        Using cnn As New MySqlConnection(strConnection)
-            cnn.Open()
-            Using cmd As New MySqlCommand(strSQL, cnn)
-                For i As Integer = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, If(values(i), DBNull.Value))
-                Next
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        Query(strSQL, values)
     End Sub
 
     Protected Shared Sub AddSNAME(ByVal intMain As Integer, ByVal lngSub As Long, ByVal strNM As String, Optional ByVal strNM2 As String = Nothing, Optional ByVal objValue1 As Object = Nothing, Optional ByVal objValue2 As Object = Nothing)
