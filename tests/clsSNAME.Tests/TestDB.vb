@@ -4,7 +4,7 @@ Imports MySqlConnector
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' テスト共通：各テストの前に表を空にし、呼び出し側と同じく接続を開いた mclsSNAME を用意する。
+''' テスト共通：各テストの前後に表を空にし、呼び出し側と同じく接続を開いた mclsSNAME を用意する。
 ''' 準備と確認のＳＱＬは値をパラメータ(@p0, @p1 ...)で渡す。
 ''' </summary>
 Public MustInherit Class TestDB
@@ -18,9 +18,7 @@ Public MustInherit Class TestDB
     Private ReadOnly mlngLogLength As Long
 
     Protected Sub New()
-        For Each strTable In {"SNAME", "SSNAME", "TENPO", "SITZM", "HACYU"}
-            Exec("DELETE FROM " & strTable)
-        Next
+        EmptyTables()
         mlngLogLength = If(File.Exists(strLogFile), New FileInfo(strLogFile).Length, 0)
 
         mobj.mcnnMate.ConnectionString = strConnection
@@ -33,6 +31,13 @@ Public MustInherit Class TestDB
 
     Public Sub Dispose() Implements IDisposable.Dispose
         mobj.mcnnMate.Close()
+        EmptyTables()
+    End Sub
+
+    Private Shared Sub EmptyTables()
+        For Each strTable In {"SNAME", "SSNAME", "TENPO", "SITZM", "HACYU"}
+            Exec("DELETE FROM " & strTable)
+        Next
     End Sub
 
     Protected Shared Function Query(ByVal strSQL As String, ByVal ParamArray values() As Object) As DataTable
