@@ -110,7 +110,7 @@ Public Class mclsSNAME
         End Try
         ' Runs on success and on failure, so the shared reader does not stay open for the next
         ' command on mcmdMate.
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
     'SNAME DATATABLE GET
@@ -161,7 +161,7 @@ Public Class mclsSNAME
 
             fncSNAME_DataTable_Get_DM = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
     'SNAME DATATABLE GET
@@ -243,7 +243,7 @@ Public Class mclsSNAME
 
             FncSNAME_DataTable_Get_KYKSO = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
     End Function
 
     Public Function fncSNAME_DataTable_Get_LABEL(ByRef DBTable As DataTable) As Boolean
@@ -282,7 +282,7 @@ Public Class mclsSNAME
 
             fncSNAME_DataTable_Get_LABEL = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
     ' SUB値、VALUE1、VALUE2を取得する
@@ -324,7 +324,7 @@ Public Class mclsSNAME
 
             FncSubValue1Value2_Get = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
     ' SUB値、VALUE1を取得する
@@ -366,7 +366,7 @@ Public Class mclsSNAME
 
             FncSubValue1_Get = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
     ''' <summary>
@@ -443,7 +443,7 @@ Public Class mclsSNAME
             End With
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
     End Function
     Public Function fncSNAME_MainCheck() As Boolean
         ' The SUB 0 row is the group's header and its NM names the MAIN group itself, as
@@ -472,7 +472,7 @@ Public Class mclsSNAME
             End With
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
     End Function
 
     Public Function fncSNAME_SubCheck() As Boolean
@@ -493,7 +493,7 @@ Public Class mclsSNAME
         '２）既存チェック
         fncSNAME_SubCheck = fncSQL_Read_Exec(strSQL)
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
     End Function
     'SNAME SELECT
     Public Function fncSNAME_Select() As String
@@ -563,7 +563,7 @@ Public Class mclsSNAME
             End With
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
     End Function
 
@@ -621,7 +621,7 @@ Public Class mclsSNAME
 
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
     End Function
 
@@ -776,7 +776,7 @@ Public Class mclsSNAME
             fncSQL_DataTable_Index_Get = False
 
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
     '
@@ -823,7 +823,7 @@ Public Class mclsSNAME
 
             fncSQL_DataTable_DataGridIndex_Get = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
 
@@ -1443,7 +1443,7 @@ Public Class mclsSNAME
 
             fncMainDBTable = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
     '''------------------------------------------------------------------------------
@@ -1491,7 +1491,7 @@ Public Class mclsSNAME
 
         End Try
 
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
 
@@ -1573,7 +1573,7 @@ Public Class mclsSNAME
 
             FncSNAME_DataTable_Get = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
     End Function
 
     '
@@ -1623,7 +1623,7 @@ Public Class mclsSNAME
 
             FncSNAME_DataTable_Get_1 = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
 
@@ -1665,7 +1665,7 @@ Public Class mclsSNAME
 
             fncSNAME_DataTable_Get_2 = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
 
@@ -1745,7 +1745,7 @@ Public Class mclsSNAME
 
             FncSNAME_DataTable_Get_3 = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
     End Function
 
     '
@@ -1786,7 +1786,7 @@ Public Class mclsSNAME
 
             fncSNAME_DataTable_Get_NM = False
         End Try
-        If drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()        'DataReaderオブジェクトクローズ
 
     End Function
 
@@ -1928,7 +1928,7 @@ Public Class mclsSNAME
             End With
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
         Return Return_size
     End Function
 
@@ -2054,7 +2054,7 @@ Public Class mclsSNAME
 
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
         Return Return_size
     End Function
 
@@ -2062,8 +2062,8 @@ Public Class mclsSNAME
     Public Function FncSIZEPATTERN_ITEM_Check(ByVal intPattern As Integer) As Boolean
 
         ' Returns True when pattern intPattern is not used by any live row (DELDATE = 0) of SITZM
-        ' or HACYU for the company, and False when it is. HACYU is queried only when the SITZM
-        ' count is 0.
+        ' or HACYU for the company, and False when it is or when a count query fails. HACYU is
+        ' queried only when the SITZM count is 0.
         Dim strSQL As String = ""
         Dim strPGMID As String = mstrPGMID
 
@@ -2088,6 +2088,7 @@ Public Class mclsSNAME
                     ' COUNT(*) always returns one row, so fncSQL_Read_Exec is True whenever the
                     ' query runs and the count decides.
                     If CInt(.Item("COUNT")) = 0 Then
+                        .Close()
                         strSQL = " SELECT "
                         strSQL = strSQL & "  COUNT(*) AS COUNT"
                         strSQL = strSQL & " FROM HACYU "
@@ -2115,9 +2116,9 @@ Public Class mclsSNAME
 
             End With
         End If
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
-        Return blnFlag
+        Return blnFlag And FncSIZEPATTERN_ITEM_Check
     End Function
 
 
@@ -2187,6 +2188,7 @@ Public Class mclsSNAME
             mobjcommDB.psbログ出力ERR(mstrPGMID, strSQL, Nothing)
             fncSQL_DataTable_EXEC_SizePattern = False
         End Try
+        If objDtrReader IsNot Nothing Then objDtrReader.Close()
     End Function
 
     '''------------------------------------------------------------------------------
@@ -2359,7 +2361,7 @@ Public Class mclsSNAME
             End With
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
         Return Return_size
     End Function
 
@@ -2501,7 +2503,7 @@ Public Class mclsSNAME
 
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
         Return Return_size
     End Function
 
@@ -2531,6 +2533,7 @@ Public Class mclsSNAME
             With drdMate
                 If .Read Then
                     If CInt(.Item("COUNT")) = 0 Then
+                        .Close()
                         strSQL = " SELECT "
                         strSQL = strSQL & "  COUNT(*) AS COUNT"
                         strSQL = strSQL & " FROM HACYU "
@@ -2558,9 +2561,9 @@ Public Class mclsSNAME
 
             End With
         End If
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
-        Return blnFlag
+        Return blnFlag And FncSIZEPATTERN_ITEM_Check15
     End Function
 
 
@@ -2620,6 +2623,7 @@ Public Class mclsSNAME
             mobjcommDB.psbログ出力ERR(mstrPGMID, strSQL, Nothing)
             fncSQL_DataTable_EXEC_SizePattern15 = False
         End Try
+        If objDtrReader IsNot Nothing Then objDtrReader.Close()
     End Function
 
     '''------------------------------------------------------------------------------
@@ -2816,7 +2820,7 @@ Public Class mclsSNAME
             End With
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
     End Function
 
     Public Function fncSSNAME_SubCheck() As Boolean
@@ -2838,7 +2842,7 @@ Public Class mclsSNAME
         '２）既存チェック
         fncSSNAME_SubCheck = fncSQL_Read_Exec(strSQL)
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
     End Function
 
     'その他名検索
@@ -2866,9 +2870,8 @@ Public Class mclsSNAME
         strSQL = strSQL & "    AND SUB    = " & mudtSSNAME(lngCount).mlngSUB
         strSQL = strSQL & "  ORDER BY 1, 2 "
 
-        ' The previous reader is closed first because drdMate is shared; drdMate must already hold
-        ' a reader when this runs.
-        drdMate.Close()
+        ' The previous reader, if any, is closed first because drdMate is shared.
+        If drdMate IsNot Nothing Then drdMate.Close()
         Return fncSQL_Read_Exec(strSQL)
 
     End Function
@@ -2932,9 +2935,10 @@ Public Class mclsSNAME
         Dim strSQL As String = ""
         Dim lngCount As Integer = intIndex
 
-        ' This lookup leaves drdMate open; inside fncCreateTransa it runs under mtrnOracle because
-        ' the shared command still carries it.
+        ' Inside fncCreateTransa this lookup runs under mtrnOracle because the shared command
+        ' still carries it. Its reader is closed once ret is known.
         Dim ret As Boolean = fncSSNAME_Select(intIndex)
+        If drdMate IsNot Nothing Then drdMate.Close()
         'SSNAME
         '存在する場合：UPDATE文生成
         '存在しない場合：INSERT文生成

@@ -72,7 +72,9 @@ Namespace System.Data.OracleClient
             Return New OracleDataReader(dtb)
         End Function
 
+        ' A data adapter would open a closed connection by itself; OracleClient refuses instead.
         Private Function fncCommand() As MySqlCommand
+            If Connection.mcnn.State <> ConnectionState.Open Then Throw New InvalidOperationException("The connection is closed.")
             Dim cmd As New MySqlCommand(fncOracleText(CommandText), Connection.mcnn)
             cmd.CommandType = CommandType
             Return cmd

@@ -88,16 +88,17 @@ Public Class ListTests
         AddSNAME(20, 2, "K2")
         AddSNAME(20, 3, "K3")
 
+        ' 新しいインスタンスの最初の呼び出しが失敗しても False を返す
+        Assert.False(mobj.FncSNAME_DataTable_Get_KYKSO(Fresh(), False, False, 1, 1, 2, 3))
+        Assert.Contains("ERROR clsSNAME SQL: ORDER BY 1,2", LogSince())
+        Assert.True(mobj.FncSNAME_DataTable_Get_KYKSO(Fresh(), True, True, 1, 1, 2, 3))
+        Assert.Equal("1/2,1/3,99999/2,99999/3", Rows())
         Assert.True(mobj.FncSNAME_DataTable_Get(Fresh(), True, True, 1, 2))
         Assert.Equal("1/1,1/2,2/1,2/2,99999/1,99999/2", Rows())
         Assert.True(mobj.FncSNAME_DataTable_Get_3(Fresh(), True, False, 3, 3, 20))
         Assert.Equal("3/1,3/2,3/3", Rows())
         Assert.True(mobj.FncSNAME_DataTable_Get_3(Fresh(), False, True, 0, 0, 5))
         Assert.Equal("99999/1,99999/2", Rows())
-        Assert.True(mobj.FncSNAME_DataTable_Get_KYKSO(Fresh(), True, True, 1, 1, 2, 3))
-        Assert.Equal("1/2,1/3,99999/2,99999/3", Rows())
-        Assert.False(mobj.FncSNAME_DataTable_Get_KYKSO(Fresh(), False, False, 1, 1, 2, 3))
-        Assert.Contains("ERROR clsSNAME SQL: ORDER BY 1,2", LogSince())
         Assert.True(mobj.FncSNAME_DataTable_Get_1(Fresh()))
         Assert.Equal("1/10-0,2/20-30", String.Join(",", mdtb.Select("", "TZONE").Select(Function(r) String.Join("/", r.ItemArray))))
     End Sub

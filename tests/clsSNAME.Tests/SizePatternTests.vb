@@ -56,6 +56,11 @@ Public Class SizePatternTests
         Assert.True(mobj.FncSIZEPATTERN_ITEM_Check15(5))
         Assert.False(mobj.FncSIZEPATTERN_ITEM_Check15(6))
         Assert.False(mobj.FncSIZEPATTERN_ITEM_Check15(7))
+
+        ' 件数が読めなければ使用中とみなす
+        mobj.mcnnMate.Close()
+        Assert.False(mobj.FncSIZEPATTERN_ITEM_Check(5))
+        Assert.False(mobj.FncSIZEPATTERN_ITEM_Check15(5))
     End Sub
 
     <Fact>

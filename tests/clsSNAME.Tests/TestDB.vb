@@ -25,8 +25,6 @@ Public MustInherit Class TestDB
         mobj.mcnnMate.Open()
         mobj.mintKaisya = KAISYA
         mobj.mintMain = 12
-        ' 保守画面と同じく、先に一覧を読んでおく
-        mobj.fncSQL_DataTable_Index_Get(New DataTable)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
