@@ -66,7 +66,7 @@ Namespace System.Data.OracleClient
         ' not, so the whole result is read at once and the reader serves the buffered rows.
         Public Function ExecuteReader() As OracleDataReader
             Dim dtb As New DataTable
-            Using adp As New MySqlDataAdapter(fncCommand())
+            Using cmd As MySqlCommand = fncCommand(), adp As New MySqlDataAdapter(cmd)
                 adp.Fill(dtb)
             End Using
             Return New OracleDataReader(dtb)
