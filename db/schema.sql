@@ -1,4 +1,4 @@
--- Tables the jobs of clsSNAME read and write, in Oracle's DDL (MariaDB takes it in Oracle mode).
+-- Tables clsSNAME reads and writes, in Oracle's DDL (MariaDB takes it in Oracle mode).
 CREATE TABLE SNAME (
     KAISYA  NUMBER(5)     NOT NULL,
     MAIN    NUMBER(5)     NOT NULL,

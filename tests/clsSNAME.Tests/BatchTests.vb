@@ -1,4 +1,4 @@
-''' <summary>ジョブ7・8・18：一括保存(SSNAME へのミラー)、呼び出し側トランザクション、エラー時のログとロールバック</summary>
+''' <summary>一括保存(SSNAME へのミラー)、呼び出し側トランザクション、エラー時のログとロールバック</summary>
 Public Class BatchTests
     Inherits TestDB
 

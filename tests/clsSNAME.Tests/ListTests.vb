@@ -1,4 +1,4 @@
-''' <summary>ジョブ9〜14：一覧の取得</summary>
+''' <summary>一覧の取得</summary>
 Public Class ListTests
     Inherits TestDB
 

@@ -1,4 +1,4 @@
-''' <summary>ジョブ1〜6：１件の登録・変更・削除・取得と存在チェック</summary>
+''' <summary>１件の登録・変更・削除・取得と存在チェック</summary>
 Public Class SingleEntryTests
     Inherits TestDB
 

@@ -1,4 +1,4 @@
-''' <summary>ジョブ15〜17：サイズパターンの展開と使用チェック</summary>
+''' <summary>サイズパターンの展開と使用チェック</summary>
 Public Class SizePatternTests
     Inherits TestDB
 
