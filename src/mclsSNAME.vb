@@ -1370,7 +1370,7 @@ Public Class mclsSNAME
         ' The Transaction stays set on the shared command after this returns, so later reads
         ' through mcmdMate also run under mtrnOracle.
         mcmdMate.Transaction = mtrnOracle
-        intRetSNAME = CInt(intRetSNAME + mcmdMate.ExecuteNonQuery)
+        intRetSNAME = intRetSNAME + mcmdMate.ExecuteNonQuery
 
     End Function
 
@@ -1397,7 +1397,7 @@ Public Class mclsSNAME
 
         End With
         mcmdMate.Transaction = mtrnOracle
-        intRetSSNAME = CInt(intRetSSNAME + mcmdMate.ExecuteNonQuery) 
+        intRetSSNAME = intRetSSNAME + mcmdMate.ExecuteNonQuery 
     End Function
 
     Public Function fncMainDBTable(ByRef dtbMain As DataTable, ByVal intMainKey As Integer, ByVal lngSubKeyFrom As Long, ByVal lngSubKeyTo As Long) As Boolean
