@@ -1923,13 +1923,13 @@ Public Class mclsSNAME
                     End If
                 End While
 
-                Return_size = dtb.Rows.Count
+                return_size = dtb.Rows.Count
 
             End With
         End If
 
         If drdMate IsNot Nothing Then drdMate.Close()
-        Return Return_size
+        Return return_size
     End Function
 
     '------------------------------------------------------------------------------
@@ -2049,13 +2049,13 @@ Public Class mclsSNAME
                     End If
                 End While
 
-                Return_size = dtb.Rows.Count
+                return_size = dtb.Rows.Count
             End With
 
         End If
 
         If drdMate IsNot Nothing Then drdMate.Close()
-        Return Return_size
+        Return return_size
     End Function
 
     'パターンにと値があるか確認
@@ -2356,13 +2356,13 @@ Public Class mclsSNAME
                     End If
                 End While
 
-                Return_size = dtb.Rows.Count
+                return_size = dtb.Rows.Count
 
             End With
         End If
 
         If drdMate IsNot Nothing Then drdMate.Close()
-        Return Return_size
+        Return return_size
     End Function
 
     ''' <summary>
@@ -2498,13 +2498,13 @@ Public Class mclsSNAME
                     End If
                 End While
 
-                Return_size = dtb.Rows.Count
+                return_size = dtb.Rows.Count
             End With
 
         End If
 
         If drdMate IsNot Nothing Then drdMate.Close()
-        Return Return_size
+        Return return_size
     End Function
 
     'パターンにと値があるか確認
