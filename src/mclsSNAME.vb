@@ -421,7 +421,6 @@ Public Class mclsSNAME
         ' holds its name, or a single space when NM is null. It is emptied beforehand, so it is
         ' empty on False.
         Dim strSQL As String = ""
-        Dim strPGMID As String = mstrPGMID
         fncSname_Check = False
 
         strSQL = " SELECT "
@@ -450,7 +449,6 @@ Public Class mclsSNAME
         ' fncSQL_DataTable_DataGridIndex_Get lists groups from these rows. True when that header
         ' exists.
         Dim strSQL As String = ""
-        Dim strPGMID As String = mstrPGMID
         fncSNAME_MainCheck = False
 
         strSQL = " SELECT "
@@ -478,9 +476,7 @@ Public Class mclsSNAME
     Public Function fncSNAME_SubCheck() As Boolean
         ' True when the group has at least one detail row (SUB > 0); no row data is kept.
         Dim strSQL As String = ""
-        Dim strPGMID As String = mstrPGMID
         fncSNAME_SubCheck = False
-        Dim ReadCOUNT As Integer = 0
 
         strSQL = " SELECT "
         strSQL = strSQL & "  NVL(NM, ' ') "
@@ -501,7 +497,6 @@ Public Class mclsSNAME
         ' element 0's SUB, ordered by SUB then NM. The SUB 0 header is included unless element 0
         ' is the header.
         Dim strSQL As String = ""
-        Dim strPGMID As String = mstrPGMID
         fncSNAME_Select = False
 
         strSQL = " SELECT "
@@ -528,7 +523,6 @@ Public Class mclsSNAME
         ' row is missing or the query fails, and element 0 is then unchanged.
         Dim strSQL As String = ""
 
-        Dim strPGMID As String = mstrPGMID
         fncその他名_get = False
 
         strSQL = " SELECT "
@@ -574,7 +568,6 @@ Public Class mclsSNAME
         ' KANA are set; KAISYA, the dates and the flags keep whatever the element held. With no
         ' rows it returns False and the array is left as it was.
         Dim strSQL As String = ""
-        Dim strPGMID As String = mstrPGMID
         fncその他名複数_get = False
 
         Dim lngCount As Integer = 0
@@ -643,7 +636,6 @@ Public Class mclsSNAME
         ' must close it. HasRows does not advance the reader, so the caller's first Read returns
         ' the first row. Returns False both for zero rows and for a logged error, and callers
         ' cannot tell the two apart.
-        Dim strRecordsAffect As String
 
         '１）ＳＱＬ作成
 
@@ -692,8 +684,6 @@ Public Class mclsSNAME
         Dim objDtrReader As OracleDataReader            '②
 
         Dim intRecordsAffected As Integer
-
-        Dim objList As New ArrayList
 
         intRecordsAffected = 0                        '①strSQL発行は失敗と考える
 
@@ -966,7 +956,6 @@ Public Class mclsSNAME
         ' operation. The affected-row count is not checked, so an UPDATE or DELETE that matches no
         ' row still commits and returns True.
         Dim objException As Exception
-        Dim strQuery As String
         mtrnOracle = mcnnMate.BeginTransaction
         Try
             '１）BEGIN処理
@@ -1175,15 +1164,12 @@ Public Class mclsSNAME
         '          (test as oracle.xxx)
         '************************************************************************************
 
-        Dim intRecordsAffect As Integer
-
         ' Applies entries 0 to mintMax - 1 of mudtSNAME to SNAME and mirrors each one into SSNAME,
         ' all in one transaction. Any exception, from building or from running any statement,
         ' rolls back every entry; Commit runs only after the last one. The strSQL argument is
         ' overwritten before use, so on failure it holds the text of the last statement for the
         ' error log.
         Dim objException As Exception
-        Dim strQuery As String
 
         Dim int_SNAME As Integer             'その他名マスタ
         Dim int_SSNAME As Integer
@@ -1805,7 +1791,6 @@ Public Class mclsSNAME
         Dim strSQL As String = ""
         Dim intNumber As Integer
         Dim intNumberSet As Integer
-        Dim lngCount As Integer
 
         return_size = -1
         intNumber = -1
@@ -1945,7 +1930,6 @@ Public Class mclsSNAME
         Dim strSQL As String = ""
         Dim intNumber As Integer
         Dim intNumberSet As Integer
-        Dim lngCount As Integer
 
         return_size = -1
         intNumber = -1
@@ -2065,7 +2049,6 @@ Public Class mclsSNAME
         ' or HACYU for the company, and False when it is or when a count query fails. HACYU is
         ' queried only when the SITZM count is 0.
         Dim strSQL As String = ""
-        Dim strPGMID As String = mstrPGMID
 
         FncSIZEPATTERN_ITEM_Check = False
         Dim blnFlag As Boolean = True
@@ -2133,7 +2116,6 @@ Public Class mclsSNAME
         Dim objDtrReader As OracleDataReader
         Dim drwFind As DataRow
         Dim intCDSIZEPA As Integer
-        Dim intNMSIZEPA As String
         Dim objKey(0) As Object
         Dim strMixName As String = ""
         Dim objException As Exception
@@ -2232,7 +2214,6 @@ Public Class mclsSNAME
         Dim strSQL As String = ""
         Dim intNumber As Integer
         Dim intNumberSet As Integer
-        Dim lngCount As Integer
 
         return_size = -1
         intNumber = -1
@@ -2374,7 +2355,6 @@ Public Class mclsSNAME
         Dim strSQL As String = ""
         Dim intNumber As Integer
         Dim intNumberSet As Integer
-        Dim lngCount As Integer
 
         return_size = -1
         intNumber = -1
@@ -2512,7 +2492,6 @@ Public Class mclsSNAME
 
         ' Same check as FncSIZEPATTERN_ITEM_Check, against SITZM and then HACYU.
         Dim strSQL As String = ""
-        Dim strPGMID As String = mstrPGMID
 
         FncSIZEPATTERN_ITEM_Check15 = False
         Dim blnFlag As Boolean = True
@@ -2575,7 +2554,6 @@ Public Class mclsSNAME
         Dim objDtrReader As OracleDataReader
         Dim drwFind As DataRow
         Dim intCDSIZEPA As Integer
-        Dim intNMSIZEPA As String
         Dim objKey(0) As Object
         Dim strMixName As String = ""
         Dim objException As Exception
@@ -2738,9 +2716,7 @@ Public Class mclsSNAME
         ' never commits; the caller commits. On failure it rolls back mtrnOracle, which also
         ' discards every earlier statement of that transaction, and returns False. The transaction
         ' is then finished, so the caller should not commit or reuse it after a False return.
-        Dim intCount As Integer = 0
 
-        Dim strQuery As String
         Dim intRecordsAffect As Integer
 
         Dim objException As Exception
@@ -2798,7 +2774,6 @@ Public Class mclsSNAME
         ' Queries SNAME with the same filter as fncSNAME_MainCheck; mstrSname_Name receives the
         ' header name, or stays empty when there is none.
         Dim strSQL As String = ""
-        Dim strPGMID As String = mstrPGMID
         fncSSNAME_MainCheck = False
 
         strSQL = " SELECT "
@@ -2827,9 +2802,7 @@ Public Class mclsSNAME
         ' Queries SNAME with the same filter as fncSNAME_SubCheck; True when the group has any
         ' detail row.
         Dim strSQL As String = ""
-        Dim strPGMID As String = mstrPGMID
         fncSSNAME_SubCheck = False
-        Dim ReadCOUNT As Integer = 0
 
         strSQL = " SELECT "
         strSQL = strSQL & "  NVL(NM, ' ') "
@@ -2852,7 +2825,6 @@ Public Class mclsSNAME
         ' Looks up SSNAME by mintKaisya, mintMain and the element's mlngSUB, and returns True only
         ' when the row exists. The new reader is left open for the caller.
         Dim strSQL As String = ""
-        Dim strPGMID As String = mstrPGMID
         fncSSNAME_Select = False
 
         Dim lngCount As Integer = intIndex
@@ -2892,8 +2864,6 @@ Public Class mclsSNAME
         Dim objException As Exception   '①
         ' Same contract as fncSQL_Read_Exec: True only when rows exist, with the reader left open
         ' in drdMate for the caller to close.
-        Dim strQuery As String
-        Dim strRecordsAffect As String
 
         '１）ＳＱＬ作成
 
