@@ -47,10 +47,10 @@ Public Class mclsSNAME
     Public mintMain As Integer
     Public mlngSub As Long
     'SN3020-----------------------------------------------------------------
-    Public mintFromMain As Integer
     ''' <summary>
     ''' MAIN range, both ends inclusive, for fncその他名複数_get and the size pattern loaders.
     ''' </summary>
+    Public mintFromMain As Integer
     Public mintToMain As Integer
 
     ''' <summary>
@@ -3052,13 +3052,13 @@ Public Class mclsSNAME
         Return strSQL
     End Function
 
+    ''' <summary>
+    ''' One SNAME row plus working flags. Element 0 also carries the batch-wide audit values
+    ''' (SETDATE, KOSDATE, KOSTIME, HENDATE, TNMTNO, PGMID). The statement builders take these
+    ''' from element 0 whatever the index.
+    ''' </summary>
     Public Structure Data
 
-        ''' <summary>
-        ''' One SNAME row plus working flags. Element 0 also carries the batch-wide audit values
-        ''' (SETDATE, KOSDATE, KOSTIME, HENDATE, TNMTNO, PGMID). The statement builders take these
-        ''' from element 0 whatever the index.
-        ''' </summary>
         Public mintKAISYA As Integer
 
         Public mintMAIN As Integer
